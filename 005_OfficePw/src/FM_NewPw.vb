@@ -1,0 +1,3 @@
+Partial Class FM_NewPw
+
+End Class

@@ -36,7 +36,7 @@ Module MdMain
     ''' <summary>
     ''' This resolves under the local application data folder of the account the process runs as.
     ''' </summary>
-    Dim xmlDir As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\DorteDor\OfficePW\menudat.xml"
+    Dim xmlDir As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\DorteDor\OfficePwV5\menudat.xml"
 
     Private UserAnAdmin As String
     Private Notice As String

@@ -1,5 +1,23 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class FM_Main
     Inherits System.Windows.Forms.Form
+
+    'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Windows フォーム デザイナーで必要です。
+    Private components As System.ComponentModel.IContainer
+
+    ' IconImageList の、キー付きの 10 枚の後に続くイメージ
+    Public Const ICON_PDF As Integer = 10
+    Public Const ICON_ZIP As Integer = 11
+    Public Const ICON_WORDSEARCH As Integer = 12
 
     'メモ: 以下のプロシージャは Windows フォーム デザイナーで必要です。
     'Windows フォーム デザイナーを使用して変更できます。  
@@ -608,4 +626,65 @@ Partial Class FM_Main
     Friend WithEvents ToolStripStatusLabel1 As ToolStripStatusLabel
     Friend WithEvents ToolStripStatusLabel2 As ToolStripStatusLabel
     Friend WithEvents btnUpdate As Button
+    Friend WithEvents ToolStripStatusLabel3 As ToolStripStatusLabel
+    Friend WithEvents ProgressBar_Ivent As ToolStripProgressBar
+    Friend WithEvents P_ListButton As Panel
+    Friend WithEvents NoClearPanel As Panel
+    Friend WithEvents BTN_CheckOnOff As Button
+    Friend WithEvents BTN_SelClear As Button
+    Friend WithEvents BTN_Sync As Button
+    Friend WithEvents BTN_Clear As Button
+    Friend WithEvents Panel1 As Panel
+    Friend WithEvents PWord As Panel
+    Friend WithEvents btnWordSearch As Button
+    Friend WithEvents TBSearchWord As TextBox
+    Friend WithEvents btnWordSearchSetting As Button
+    Friend WithEvents btnMyNumber As Button
+    Friend WithEvents P_Button As Panel
+    Friend WithEvents CbDispPass As CheckBox
+    Friend WithEvents LBLPassWord2 As Label
+    Friend WithEvents TBPassWord2 As TextBox
+    Friend WithEvents BtnClearPassword As Button
+    Friend WithEvents LBLPassWord As Label
+    Friend WithEvents TBPassWord As TextBox
+    Friend WithEvents PTopNew As Panel
+    Friend WithEvents Label2 As Label
+    Friend WithEvents IBTN_Edition As VbPowerPack.ImageButton
+    Friend WithEvents Label1 As Label
+    Friend WithEvents IBTN_Title As VbPowerPack.ImageButton
+    Friend WithEvents IBTN_VerNo As VbPowerPack.ImageButton
+    Friend WithEvents IBTN_VerTitle As VbPowerPack.ImageButton
+    Friend WithEvents ListViewContextMenu As ContextMenuStrip
+    Friend WithEvents 開くToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents IconImageList As ImageList
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents BackgroundWorker1 As System.ComponentModel.BackgroundWorker
+    Friend WithEvents ToolTip1 As ToolTip
+    Friend WithEvents MenuStrip1 As MenuStrip
+    Friend WithEvents ファイルFToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents 終了XToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents 機能FToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents パスワード登録DToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents パスワード抹消DToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents MItem_CheckBefore As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As ToolStripSeparator
+    Friend WithEvents 文字列検索TToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents 文字列検索設定WToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents マイナンバーチェックMToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As ToolStripSeparator
+    Friend WithEvents MItem_EraseListAll As ToolStripMenuItem
+    Friend WithEvents MItem_SelClear As ToolStripMenuItem
+    Friend WithEvents MItem_SyncList As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As ToolStripSeparator
+    Friend WithEvents 実行ログ表示LToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ツールTToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents コンテキストメニュー追加AToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents コンテキストメニュー解除DToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents 設定ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ヘルプHToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents 目次CAdobeReader必要ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemSW As ToolStripMenuItem
+    Friend WithEvents バージョン情報AToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents Timer2 As System.Windows.Forms.Timer
+    Friend WithEvents PageSetupDialog1 As PageSetupDialog
 End Class

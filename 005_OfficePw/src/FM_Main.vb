@@ -16,7 +16,7 @@ Partial Public Class FM_Main
     Friend WithEvents compatibilityChk As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents NoPermitPanel As TRPanel.ClearPanel
 
-    Private Sub コンテキストメニュー追加AToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub コンテキストメニュー追加AToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles コンテキストメニュー追加AToolStripMenuItem.Click
         Dim NotFound_txt As String = ""
         Dim NotAdmin_txt As String = ""
         Dim Title_txt As String = ""
@@ -54,7 +54,7 @@ Partial Public Class FM_Main
         End Try
     End Sub
 
-    Private Sub コンテキストメニュー解除DToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub コンテキストメニュー解除DToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles コンテキストメニュー解除DToolStripMenuItem.Click
 
         Dim NotFound_txt As String = ""
         Dim NotAdmin_txt As String = ""
@@ -88,7 +88,7 @@ Partial Public Class FM_Main
         End Try
     End Sub
 
-    Private Sub ToolStripMenuItemSW_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub ToolStripMenuItemSW_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripMenuItemSW.Click
         Dim swChecklistOk = New FM_SwOk()
         Dim swChecklistMi = New FM_SwMi()
         If sw_ok = True Then
@@ -101,7 +101,7 @@ Partial Public Class FM_Main
 
     End Sub
 
-    Private Sub 目次CAdobeReader必要ToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub 目次CAdobeReader必要ToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles 目次CAdobeReader必要ToolStripMenuItem.Click
         Dim Lang As Boolean
         Lang = check_Lang()
         Dim OnlineHelp1 As String
@@ -116,22 +116,32 @@ Partial Public Class FM_Main
         ' The manual is picked by culture, not by the Lang flag computed above.
         If System.Globalization.CultureInfo.CurrentCulture.ToString() = "ja-JP" Then
 
-            Process.Start("https://www.product-site.example/download/OfficePWV5_Manual_jp.pdf")
+            OpenUrl("https://www.product-site.example/download/OfficePWV5_Manual_jp.pdf")
         Else
-            Process.Start("https://www.product-site.example/download/OfficePWV5_Manual_en.pdf")
+            OpenUrl("https://www.product-site.example/download/OfficePWV5_Manual_en.pdf")
         End If
     End Sub
 
-    Private Sub バージョン情報AToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
-        Process.Start("http://www.product-site.example/")
+    Private Sub バージョン情報AToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles バージョン情報AToolStripMenuItem.Click
+        OpenUrl("http://www.product-site.example/")
     End Sub
 
-    Private Sub マイナンバーチェックMToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    ' Opens the page in the default browser. Mono 6.8 cannot open a URL through Process.Start
+    ' (mono/mono#19836); xdg-open does it there.
+    Private Sub OpenUrl(url As String)
+        Try
+            Process.Start(url)
+        Catch ex As Win32Exception When Environment.OSVersion.Platform = PlatformID.Unix
+            Process.Start("xdg-open", url)
+        End Try
+    End Sub
+
+    Private Sub マイナンバーチェックMToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles マイナンバーチェックMToolStripMenuItem.Click
         btnMyNumber_Click(sender, e)
     End Sub
 
     ' 互換性
-    Private Sub compatibilityChk_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub compatibilityChk_Click(sender As System.Object, e As System.EventArgs) Handles compatibilityChk.Click
         'ユーザー用格納フォルダ
         Dim INIPATH As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\DorteDor\OfficePwV5\"
 
@@ -151,7 +161,7 @@ Partial Public Class FM_Main
 
     End Sub
 
-    Private Sub btnWordSearchSetting_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btnWordSearchSetting_Click(sender As System.Object, e As System.EventArgs) Handles btnWordSearchSetting.Click
         If ListView1.SelectedItems.Count <> 0 Then
             ListView1.SelectedItems(0).Focused = False
         End If
@@ -161,17 +171,141 @@ Partial Public Class FM_Main
         g_setting.ShowDialog()
     End Sub
 
-    Private Sub 文字列検索TToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub 文字列検索TToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles 文字列検索TToolStripMenuItem.Click
         btnWordSearch_Click(sender, e)
     End Sub
 
-    Private Sub 文字列検索設定WToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub 文字列検索設定WToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles 文字列検索設定WToolStripMenuItem.Click
         g_setting.StartPosition = FormStartPosition.CenterScreen
         g_setting.ShowDialog()
     End Sub
 
-    Private Sub MItem_SelClear_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub MItem_SelClear_Click(sender As System.Object, e As System.EventArgs) Handles MItem_SelClear.Click
         BTN_SelClear_Click(sender, e)
+    End Sub
+
+    Private Sub FM_Main_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        g_setting = New FM_SearchSetting()
+        iniData = XmlIniFile.Load(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\DorteDor\OfficePwV5\" & INIFILE)
+        ' The saved flag is the inverse of the check state (see compatibilityChk_Click).
+        compatibilityChk.Checked = Not iniData.compatibilityChk
+        ListView1.SmallImageList = IconImageList
+        ListView1.Columns.Add("ファイル名", 250)
+        ListView1.Columns.Add("フォルダ", 450)
+    End Sub
+
+    ' Only the exact culture name "ja-JP" counts as Japanese.
+    Private Function check_Lang() As Boolean
+        Return System.Globalization.CultureInfo.CurrentCulture.ToString() = "ja-JP"
+    End Function
+
+    Private Sub ListView1_DragEnter(sender As Object, e As DragEventArgs) Handles ListView1.DragEnter
+        If e.Data.GetDataPresent(DataFormats.FileDrop) Then
+            e.Effect = DragDropEffects.Copy
+        End If
+    End Sub
+
+    ' Lists each dropped file of a type the tool works on, keyed by its full path.
+    Private Sub ListView1_DragDrop(sender As Object, e As DragEventArgs) Handles ListView1.DragDrop
+        For Each file As String In CType(e.Data.GetData(DataFormats.FileDrop), String())
+            If TypeImage(file) <> "" AndAlso Not ListView1.Items.ContainsKey(file) Then
+                ListView1.Items.Add(file, System.IO.Path.GetFileName(file), TypeImage(file)).SubItems.Add(System.IO.Path.GetDirectoryName(file))
+            End If
+        Next
+    End Sub
+
+    ' The IconImageList key of the file's type, or "" for a type the tool does not work on.
+    Private Function TypeImage(file As String) As String
+        Select Case System.IO.Path.GetExtension(file).ToLower()
+            Case ".doc", ".docx", ".docm"
+                Return "word"
+            Case ".xls", ".xlsx", ".xlsm"
+                Return "excel"
+            Case ".ppt", ".pptx", ".pptm"
+                Return "ppt"
+            Case ".pdf"
+                Return "pdf"
+            Case ".zip"
+                Return "zip"
+        End Select
+        Return ""
+    End Function
+
+    ' OwnerDraw is set: the list draws itself the default way.
+    Private Sub ListView1_Draw(sender As Object, e As Object) Handles ListView1.DrawColumnHeader, ListView1.DrawItem, ListView1.DrawSubItem
+        e.DrawDefault = True
+    End Sub
+
+    Private Sub btnWordSearch_Click(sender As System.Object, e As System.EventArgs) Handles btnWordSearch.Click
+        If TBSearchWord.Text.Trim.Length = 0 Then
+            MessageBox.Show("検索する文字列を入力してください。", "文字列検索", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Exit Sub
+        End If
+        ' FM_SearchSetting writes several terms as a regular expression, e.g. "a|(b c)|d".
+        Dim re As New Regex(TBSearchWord.Text)
+        MarkFiles(AddressOf re.IsMatch, ICON_WORDSEARCH)
+    End Sub
+
+    Private Sub btnMyNumber_Click(sender As System.Object, e As System.EventArgs) Handles btnMyNumber.Click
+        MarkFiles(AddressOf HasMyNumber, IconImageList.Images.IndexOfKey("mynumber"))
+    End Sub
+
+    ' Ticks the listed files whose text matches and shows them with the image at imageIndex; the
+    ' others are unticked and show their type's image again.
+    Private Sub MarkFiles(match As Func(Of String, Boolean), imageIndex As Integer)
+        Dim hits As Integer = 0
+        For Each item As ListViewItem In ListView1.Items
+            item.Checked = match(FileText(item.Name))
+            If item.Checked Then
+                item.ImageIndex = imageIndex
+                hits += 1
+            Else
+                item.ImageKey = TypeImage(item.Name)
+            End If
+        Next
+        ToolStripStatusLabel1.Text = String.Format("{0} 件中 {1} 件が該当しました。", ListView1.Items.Count, hits)
+    End Sub
+
+    ' The text of an Office Open XML file is that of the XML parts in its zip, tags left out; any
+    ' other file is read as text.
+    Private Function FileText(file As String) As String
+        Select Case System.IO.Path.GetExtension(file).ToLower()
+            Case ".docx", ".docm", ".xlsx", ".xlsm", ".pptx", ".pptm"
+                Dim text As New System.Text.StringBuilder()
+                Using zip = ZipFile.OpenRead(file)
+                    For Each part In zip.Entries.Where(Function(entry) entry.FullName.EndsWith(".xml"))
+                        Using reader As New StreamReader(part.Open())
+                            text.Append(Regex.Replace(reader.ReadToEnd(), "<[^>]*>", ""))
+                        End Using
+                    Next
+                End Using
+                Return text.ToString()
+        End Select
+        Return System.IO.File.ReadAllText(file)
+    End Function
+
+    ' A My Number is twelve digits, or 4-4-4 split by a space or a hyphen, whose last digit is the
+    ' check digit of the other eleven.
+    Private Function HasMyNumber(text As String) As Boolean
+        For Each m As Match In Regex.Matches(text, "(?<![0-9])([0-9]{4})([ -]?)([0-9]{4})\2([0-9]{4})(?![0-9])")
+            Dim digits As String = m.Groups(1).Value & m.Groups(3).Value & m.Groups(4).Value
+            ' Pn is the n-th of the first eleven digits counted from the right, Qn its weight.
+            Dim sum As Integer = 0
+            For n = 1 To 11
+                sum += Val(digits(11 - n)) * If(n <= 6, n + 1, n - 5)
+            Next
+            If Val(digits(11)) = If(sum Mod 11 <= 1, 0, 11 - sum Mod 11) Then
+                Return True
+            End If
+        Next
+        Return False
+    End Function
+
+    ' Removes the ticked files from the list.
+    Private Sub BTN_SelClear_Click(sender As System.Object, e As System.EventArgs) Handles BTN_SelClear.Click
+        For Each item In ListView1.CheckedItems.Cast(Of ListViewItem)().ToList()
+            ListView1.Items.Remove(item)
+        Next
     End Sub
 
     'カスタムパネル表示

@@ -272,13 +272,17 @@ Partial Public Class FM_Main
         Select Case System.IO.Path.GetExtension(file).ToLower()
             Case ".docx", ".docm", ".xlsx", ".xlsm", ".pptx", ".pptm"
                 Dim text As New System.Text.StringBuilder()
-                Using zip = ZipFile.OpenRead(file)
-                    For Each part In zip.Entries.Where(Function(entry) entry.FullName.EndsWith(".xml"))
-                        Using reader As New StreamReader(part.Open())
-                            text.Append(Regex.Replace(reader.ReadToEnd(), "<[^>]*>", ""))
-                        End Using
-                    Next
-                End Using
+                Try
+                    Using zip = ZipFile.OpenRead(file)
+                        For Each part In zip.Entries.Where(Function(entry) entry.FullName.EndsWith(".xml"))
+                            Using reader As New StreamReader(part.Open())
+                                text.Append(Regex.Replace(reader.ReadToEnd(), "<[^>]*>", ""))
+                            End Using
+                        Next
+                    End Using
+                Catch ex As InvalidDataException
+                    ' A file with a password is no zip: its text cannot be read.
+                End Try
                 Return text.ToString()
         End Select
         Return System.IO.File.ReadAllText(file)
@@ -306,6 +310,79 @@ Partial Public Class FM_Main
         For Each item In ListView1.CheckedItems.Cast(Of ListViewItem)().ToList()
             ListView1.Items.Remove(item)
         Next
+    End Sub
+
+    Private Sub BtnRegPassword_Click(sender As System.Object, e As System.EventArgs) Handles BtnRegPassword.Click
+        If TBPassWord.Text = "" OrElse ListView1.CheckedItems.Count = 0 Then
+            MessageBox.Show("パスワードを入力し、ファイルにチェックを付けてください。", "パスワード登録", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Exit Sub
+        End If
+        SetPasswords("", TBPassWord.Text)
+    End Sub
+
+    Private Sub btnUpdate_Click(sender As System.Object, e As System.EventArgs) Handles btnUpdate.Click
+        If TBPassWord2.Text = "" Then
+            MessageBox.Show("新しいパスワードを入力してください。", "パスワード変更", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Exit Sub
+        End If
+        SetPasswords(TBPassWord.Text, TBPassWord2.Text)
+    End Sub
+
+    ' Sets newPassword on each ticked file that opens with oldPassword ("" for none), writing the
+    ' file in place, and shows it with "passok", or "passta" when that could not be done.
+    Private Sub SetPasswords(oldPassword As String, newPassword As String)
+        For Each item As ListViewItem In ListView1.CheckedItems
+            Try
+                SetPassword(item.Name, oldPassword, newPassword)
+                item.ImageKey = "passok"
+            Catch ex As Exception
+                item.ImageKey = "passta"
+            End Try
+        Next
+    End Sub
+
+    Private Sub SetPassword(file As String, oldPassword As String, newPassword As String)
+        Select Case TypeImage(file)
+            Case "word"
+                SetOfficePassword("Word.Application", Function(app) app.Documents.Open(FileName:=file, PasswordDocument:=oldPassword), newPassword)
+            Case "excel"
+                SetOfficePassword("Excel.Application", Function(app) app.Workbooks.Open(Filename:=file, Password:=oldPassword), newPassword)
+            Case "ppt"
+                ' PowerPoint takes the open password after "::" in the file name.
+                SetOfficePassword("PowerPoint.Application", Function(app) app.Presentations.Open(FileName:=file & "::" & oldPassword), newPassword)
+            Case "pdf"
+                Using pdf = PdfSharp.Pdf.IO.PdfReader.Open(New MemoryStream(System.IO.File.ReadAllBytes(file)), oldPassword, PdfSharp.Pdf.IO.PdfDocumentOpenMode.Modify)
+                    pdf.SecuritySettings.UserPassword = newPassword
+                    pdf.Save(file)
+                End Using
+            Case "zip"
+                ' Every entry is written again under the new password; the file is replaced only
+                ' once all of them could be read.
+                Dim zipped As New MemoryStream()
+                Using input As New ICSharpCode.SharpZipLib.Zip.ZipFile(New MemoryStream(System.IO.File.ReadAllBytes(file))) With {.Password = oldPassword},
+                      output As New ICSharpCode.SharpZipLib.Zip.ZipOutputStream(zipped) With {.Password = newPassword, .IsStreamOwner = False}
+                    For Each entry As ICSharpCode.SharpZipLib.Zip.ZipEntry In input
+                        output.PutNextEntry(New ICSharpCode.SharpZipLib.Zip.ZipEntry(entry.Name) With {.DateTime = entry.DateTime})
+                        If entry.IsFile Then
+                            input.GetInputStream(entry).CopyTo(output)
+                        End If
+                    Next
+                End Using
+                System.IO.File.WriteAllBytes(file, zipped.ToArray())
+        End Select
+    End Sub
+
+    ' Through the Office application itself: open the file, set its password, save, close, quit.
+    Private Sub SetOfficePassword(progId As String, open As Func(Of Object, Object), newPassword As String)
+        Dim app As Object = CreateObject(progId)
+        Try
+            Dim doc As Object = open(app)
+            doc.Password = newPassword
+            doc.Save()
+            doc.Close()
+        Finally
+            app.Quit()
+        End Try
     End Sub
 
     'カスタムパネル表示

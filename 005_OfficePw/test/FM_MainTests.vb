@@ -198,4 +198,101 @@ Public Class FM_MainTests
         form.MItem_SelClear.PerformClick()
         Assert.Equal({"b.pdf", "d.xlsx"}, form.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
     End Sub
+
+    ''' <summary>Lists and ticks a.docx, c.zip, d.xlsx, f.pptx and p.pdf; lists g.docx unticked.</summary>
+    Private Sub TickPasswordFiles()
+        For Each name In {"a.docx", "d.xlsx", "f.pptx", "g.docx"}
+            Zip(name, "content.xml", "<t>" & name & "</t>")
+        Next
+        Zip("c.zip", "note.txt", "note")
+        Using pdf As New PdfSharp.Pdf.PdfDocument()
+            pdf.AddPage()
+            pdf.Save(Path.Combine(dir, "p.pdf"))
+        End Using
+        Drop("a.docx", "c.zip", "d.xlsx", "f.pptx", "p.pdf", "g.docx")
+        For Each item As ListViewItem In form.ListView1.Items
+            item.Checked = item.Text <> "g.docx"
+        Next
+    End Sub
+
+    ''' <summary>Whether the file opens with the password: Office files through the stand-ins,
+    ''' the PDF and the ZIP through their packages.</summary>
+    Private Function OpensWith(name As String, password As String) As Boolean
+        Dim file = Path.Combine(dir, name)
+        Try
+            Select Case Path.GetExtension(name)
+                Case ".docx"
+                    CreateObject("Word.Application").Documents.Open(FileName:=file, PasswordDocument:=password)
+                Case ".xlsx"
+                    CreateObject("Excel.Application").Workbooks.Open(Filename:=file, Password:=password)
+                Case ".pptx"
+                    CreateObject("PowerPoint.Application").Presentations.Open(FileName:=file & "::" & password)
+                Case ".pdf"
+                    PdfSharp.Pdf.IO.PdfReader.Open(file, password, PdfSharp.Pdf.IO.PdfDocumentOpenMode.Import).Dispose()
+                Case ".zip"
+                    Using zip As New ICSharpCode.SharpZipLib.Zip.ZipFile(file) With {.Password = password}
+                        zip.GetInputStream(0).ReadByte()
+                    End Using
+            End Select
+            Return True
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub RegisterAndUpdateSetThePasswordOfTheTickedFiles()
+        TickPasswordFiles()
+        Dim unticked = IO.File.ReadAllBytes(Path.Combine(dir, "g.docx"))
+
+        form.TBPassWord.Text = "secret"
+        form.BtnRegPassword.PerformClick()
+        For Each name In {"a.docx", "c.zip", "d.xlsx", "f.pptx", "p.pdf"}
+            Assert.Equal("passok", Item(name).ImageKey)
+            Assert.True(OpensWith(name, "secret"), name)
+            Assert.False(OpensWith(name, ""), name)
+        Next
+        Assert.Equal(unticked, IO.File.ReadAllBytes(Path.Combine(dir, "g.docx")))
+
+        form.TBPassWord2.Text = "new"
+        form.btnUpdate.PerformClick()
+        For Each name In {"a.docx", "c.zip", "d.xlsx", "f.pptx", "p.pdf"}
+            Assert.Equal("passok", Item(name).ImageKey)
+            Assert.True(OpensWith(name, "new"), name)
+            Assert.False(OpensWith(name, "secret"), name)
+        Next
+
+        ' A search passes by the text of an Office file with a password, which cannot be read.
+        form.TBSearchWord.Text = "docx"
+        form.btnWordSearch.PerformClick()
+        Assert.Equal({"g.docx"}, form.ListView1.CheckedItems.Cast(Of ListViewItem).Select(Function(i) i.Text))
+    End Sub
+
+    <Fact>
+    Public Sub AWrongOrEmptyPasswordChangesNothing()
+        TickPasswordFiles()
+        form.TBPassWord.Text = "secret"
+        form.BtnRegPassword.PerformClick()
+
+        ' Registering again meets files that have a password already; updating, a wrong old one.
+        form.BtnRegPassword.PerformClick()
+        Assert.Equal("passta", Item("c.zip").ImageKey)
+        form.TBPassWord.Text = "wrong"
+        form.TBPassWord2.Text = "new"
+        form.btnUpdate.PerformClick()
+        For Each name In {"a.docx", "c.zip", "d.xlsx", "f.pptx", "p.pdf"}
+            Assert.Equal("passta", Item(name).ImageKey)
+            Assert.True(OpensWith(name, "secret"), name)
+        Next
+
+        form.TBPassWord2.Text = ""
+        Assert.NotNull(WithDialog(AddressOf form.btnUpdate.PerformClick))
+        form.TBPassWord.Text = ""
+        Assert.NotNull(WithDialog(AddressOf form.BtnRegPassword.PerformClick))
+        For Each name In {"a.docx", "c.zip", "d.xlsx", "f.pptx", "p.pdf"}
+            Assert.Equal("passta", Item(name).ImageKey)
+            Assert.True(OpensWith(name, "secret"), name)
+        Next
+        Assert.True(OpensWith("g.docx", ""))
+    End Sub
 End Class

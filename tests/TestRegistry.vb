@@ -45,12 +45,20 @@ Public Module TestRegistry
         End Using
     End Function
 
-    ''' <summary>Runs a program of bin/ under Mono, as root or, with asUser, as the user nobody, and
-    ''' returns its exit code and what it printed.</summary>
+    ''' <summary>Runs a program of the test's folder under Mono, as root or, with asUser, as the user
+    ''' nobody, and returns its exit code and what it printed.</summary>
     Public Function Run(program As String, args As String, Optional asUser As Boolean = False) As Tuple(Of Integer, String)
-        Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, program)
+        Dim dir = AppDomain.CurrentDomain.BaseDirectory
         Dim asNobody = asUser AndAlso Environment.UserName = "root"
-        Dim info = New ProcessStartInfo(If(asNobody, "setpriv", "mono"), If(asNobody, "--reuid=nobody --regid=nogroup --clear-groups mono ", "") & """" & exe & """ " & args)
+        If asNobody Then
+            ' nobody may not reach the build folder, so it runs a copy.
+            dir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+            Directory.CreateDirectory(dir)
+            For Each name In {program, "libshell32.so"}
+                File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, name), Path.Combine(dir, name))
+            Next
+        End If
+        Dim info = New ProcessStartInfo(If(asNobody, "setpriv", "mono"), If(asNobody, "--reuid=nobody --regid=nogroup --clear-groups mono ", "") & """" & Path.Combine(dir, program) & """ " & args)
         info.UseShellExecute = False
         info.RedirectStandardOutput = True
         Using p = Process.Start(info)

@@ -99,11 +99,11 @@ Public Class FM_SearchSetting
         ' If all three boxes are empty, this clears the main search text.
         FM_Main.TBSearchWord.Text = strTmp
 
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub CancelBtn_Click(sender As Object, e As EventArgs) Handles CancelBtn.Click
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub FM_WordSearch_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing

@@ -36,7 +36,7 @@ Public Class FM_MainTests
                                        If dialog IsNot Nothing Then
                                            timer.Stop()
                                            onDialog?.Invoke(dialog)
-                                           dialog.Close()
+                                           If dialog.Visible Then dialog.Close()
                                        End If
                                    End Sub
             timer.Start()
@@ -161,6 +161,16 @@ Public Class FM_MainTests
                    End Sub)
         Assert.Equal({"red car", "blue", ""}, boxes)
         Assert.Equal("green|(big  red car)", form.TBSearchWord.Text)
+
+        ' The window works again after 設定 and after キャンセル, and the dialog splits the new text.
+        WithDialog(AddressOf form.btnWordSearchSetting.PerformClick,
+                   Sub(dialog)
+                       Dim setting = CType(dialog, FM_SearchSetting)
+                       boxes = {setting.TBSearchWord.Text, setting.TBSearchWord2.Text, setting.TBSearchWord3.Text}
+                       setting.CancelBtn.PerformClick()
+                   End Sub)
+        Assert.Equal({"green", "big red car", ""}, boxes)
+        Assert.NotNull(WithDialog(AddressOf form.btnWordSearchSetting.PerformClick))
     End Sub
 
     <Fact>

@@ -101,7 +101,7 @@ Module MdMain
             Environment.Exit(1)
         End If
         ' The stored folder is joined straight onto "OfficePWCom.exe" with no separator, so it
-        ' must end in a backslash. For example, "C:\App\" gives C:\App\OfficePWCom.exe "%1".
+        ' must end in a backslash. For example, "C:\App\" gives "C:\App\OfficePWCom.exe" "%1".
         pInsDir = GetInsDir()
 
         '　既存のメニュー削除
@@ -109,26 +109,26 @@ Module MdMain
         ' DeleteMenu has already removed last run's entries and the XML record. Running it after
         ' these calls could delete the keys just created, since a ProgId that has not changed
         ' gives the same key path.
-        AddMenu(RKEY_WORD2003, RKEY_WORDKEY, RKEY_WORDMENU, pInsDir & "OfficePWCom.exe """ & "%1" & """")
-        AddMenu(RKEY_WORD2007, RKEY_WORDKEY, RKEY_WORDMENU, pInsDir & "OfficePWCom.exe """ & "%1" & """")
-        AddMenu(RKEY_WORDMACRO, RKEY_WORDKEY, RKEY_WORDMENU, pInsDir & "OfficePWCom.exe """ & "%1" & """")
+        AddMenu(RKEY_WORD2003, RKEY_WORDKEY, RKEY_WORDMENU, """" & pInsDir & "OfficePWCom.exe"" """ & "%1" & """")
+        AddMenu(RKEY_WORD2007, RKEY_WORDKEY, RKEY_WORDMENU, """" & pInsDir & "OfficePWCom.exe"" """ & "%1" & """")
+        AddMenu(RKEY_WORDMACRO, RKEY_WORDKEY, RKEY_WORDMENU, """" & pInsDir & "OfficePWCom.exe"" """ & "%1" & """")
 
 
-        AddMenu(RKEY_EXCEL2003, RKEY_EXCELKEY, RKEY_EXCELMENU, pInsDir & "OfficePWCom.exe """ & "%1" & """")
-        AddMenu(RKEY_EXCEL2007, RKEY_EXCELKEY, RKEY_EXCELMENU, pInsDir & "OfficePWCom.exe """ & "%1" & """")
-        AddMenu(RKEY_EXCELMACRO, RKEY_EXCELKEY, RKEY_EXCELMENU, pInsDir & "OfficePWCom.exe """ & "%1" & """")
+        AddMenu(RKEY_EXCEL2003, RKEY_EXCELKEY, RKEY_EXCELMENU, """" & pInsDir & "OfficePWCom.exe"" """ & "%1" & """")
+        AddMenu(RKEY_EXCEL2007, RKEY_EXCELKEY, RKEY_EXCELMENU, """" & pInsDir & "OfficePWCom.exe"" """ & "%1" & """")
+        AddMenu(RKEY_EXCELMACRO, RKEY_EXCELKEY, RKEY_EXCELMENU, """" & pInsDir & "OfficePWCom.exe"" """ & "%1" & """")
 
-        AddMenu(RKEY_PP2003, RKEY_PPKEY, RKEY_PPMENU, pInsDir & "OfficePWCom.exe """ & "%1" & """")
-        AddMenu(RKEY_PP2007, RKEY_PPKEY, RKEY_PPMENU, pInsDir & "OfficePWCom.exe """ & "%1" & """")
-        AddMenu(RKEY_PPMACRO, RKEY_PPKEY, RKEY_PPMENU, pInsDir & "OfficePWCom.exe """ & "%1" & """")
+        AddMenu(RKEY_PP2003, RKEY_PPKEY, RKEY_PPMENU, """" & pInsDir & "OfficePWCom.exe"" """ & "%1" & """")
+        AddMenu(RKEY_PP2007, RKEY_PPKEY, RKEY_PPMENU, """" & pInsDir & "OfficePWCom.exe"" """ & "%1" & """")
+        AddMenu(RKEY_PPMACRO, RKEY_PPKEY, RKEY_PPMENU, """" & pInsDir & "OfficePWCom.exe"" """ & "%1" & """")
 
-        AddMenu(RKEY_PDF, RKEY_PDFKEY, RKEY_PDFMENU, pInsDir & "OfficePWCom.exe """ & "%1" & """")
-        AddMenu(RKEY_ZIP, RKEY_ZIPKEY, RKEY_ZIPMENU, pInsDir & "OfficePWCom.exe """ & "%1" & """")
+        AddMenu(RKEY_PDF, RKEY_PDFKEY, RKEY_PDFMENU, """" & pInsDir & "OfficePWCom.exe"" """ & "%1" & """")
+        AddMenu(RKEY_ZIP, RKEY_ZIPKEY, RKEY_ZIPMENU, """" & pInsDir & "OfficePWCom.exe"" """ & "%1" & """")
 
 
         ' The three-argument overload is for folders. It writes under HKCR\Directory\shell rather
         ' than under a file type's ProgId.
-        AddMenu(RKEY_DIRKEY, RKEY_DIRMENU, pInsDir & "OfficePWCom.exe """ & "%1" & """")
+        AddMenu(RKEY_DIRKEY, RKEY_DIRMENU, """" & pInsDir & "OfficePWCom.exe"" """ & "%1" & """")
 
 
         If Not IO.Directory.Exists(System.IO.Path.GetDirectoryName(xmlDir)) Then
@@ -188,6 +188,7 @@ Module MdMain
                 '拡張子に紐づけたいメニュー拡張子の取得 (pdf)
                 Try
                     Dim pdfInsDir As String = DirectCast(keyRef.GetValue(""), String)
+                    keyRef.Close()
                     keyRef = Registry.ClassesRoot.OpenSubKey(ext, True)
                     If keyRef Is Nothing Then
                         Return 1
@@ -208,6 +209,7 @@ Module MdMain
                 ' machine-wide default. ZIP always uses the HKCR entry.
                 keyRef = Registry.CurrentUser.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\FileExts\" & ext & "\UserChoice")
                 If keyRef Is Nothing Or ext = RKEY_ZIP Then
+                    If Not keyRef Is Nothing Then keyRef.Close()
                     keyRef = Registry.ClassesRoot.OpenSubKey(ext, True)
                     If keyRef Is Nothing Then
                         Return 1
@@ -243,6 +245,7 @@ Module MdMain
                     ' ZIP entries are attached to CompressedFolder, the shell's built-in ZIP
                     ' folder class, whatever the extension's ProgId is.
                     If ext.Equals(RKEY_ZIP) Then
+                        If Not kakuchim Is Nothing Then kakuchim.Close()
                         kakuchim = Registry.ClassesRoot.OpenSubKey("CompressedFolder", True)
                     End If
                     If kakuchim Is Nothing Then
@@ -275,7 +278,7 @@ Module MdMain
                             Return 1
                         End If
 
-                        If shellKey Is Nothing Then
+                        If shellKey Is Nothing And Not sunigiri Then
                             Return 1
                         End If
                     Catch ex As UnauthorizedAccessException

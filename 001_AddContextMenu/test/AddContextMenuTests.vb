@@ -45,6 +45,13 @@ Public Class AddContextMenuTests
     End Sub
 
     <Fact>
+    Public Sub AddMenuOfZipCreatesTheShellKeyThatCompressedFolderLacks()
+        Registry.ClassesRoot.DeleteSubKeyTree("CompressedFolder\shell")
+        Assert.Equal(0, MdMain.AddMenu(".zip", "zip.file", "Zip menu", COM))
+        Assert.Equal(COM, ValueOf("CompressedFolder\shell\Zip menu\command"))
+    End Sub
+
+    <Fact>
     Public Sub AddMenuForFoldersWritesTheFixedKeyWithTheTextAsItsValue()
         MdMain.AddMenu("Directory", "Folder menu", COM)
         Assert.Equal("Folder menu", ValueOf("Directory\shell\OfficePwV5"))

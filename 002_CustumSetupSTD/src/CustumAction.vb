@@ -125,8 +125,8 @@
         End If
 
 
-        ' With "C:\App\" the command becomes C:\App\OfficePWCom.exe "%1". Explorer replaces %1
-        ' with the clicked path, and the quotes keep a path with spaces as one argument.
+        ' With "C:\App\" the command becomes "C:\App\OfficePWCom.exe" "%1". Explorer replaces %1
+        ' with the clicked path, and the quotes keep each path with spaces as one argument.
         pInsDir = dir
 
         'Wordメニュー登録
@@ -134,28 +134,28 @@
 
         ' The DeleteMenu call above runs first. It removes keys recorded by an earlier install and
         ' deletes the record, so the file written below lists only this run's keys.
-        AddMenu(RKEY_WORD2003, RKEY_WORDKEY, RKEY_WORDMENU, pInsDir + "OfficePWCom.exe ""%1""")
-        AddMenu(RKEY_WORD2007, RKEY_WORDKEY, RKEY_WORDMENU, pInsDir + "OfficePWCom.exe ""%1""")
-        AddMenu(RKEY_WORDMACRO, RKEY_WORDKEY, RKEY_WORDMENU, pInsDir + "OfficePWCom.exe ""%1""")
+        AddMenu(RKEY_WORD2003, RKEY_WORDKEY, RKEY_WORDMENU, """" + pInsDir + "OfficePWCom.exe"" ""%1""")
+        AddMenu(RKEY_WORD2007, RKEY_WORDKEY, RKEY_WORDMENU, """" + pInsDir + "OfficePWCom.exe"" ""%1""")
+        AddMenu(RKEY_WORDMACRO, RKEY_WORDKEY, RKEY_WORDMENU, """" + pInsDir + "OfficePWCom.exe"" ""%1""")
 
         'Excelメニュー登録
-        AddMenu(RKEY_EXCEL2003, RKEY_EXCELKEY, RKEY_EXCELMENU, pInsDir + "OfficePWCom.exe ""%1""")
-        AddMenu(RKEY_EXCEL2007, RKEY_EXCELKEY, RKEY_EXCELMENU, pInsDir + "OfficePWCom.exe ""%1""")
-        AddMenu(RKEY_EXCELMACRO, RKEY_EXCELKEY, RKEY_EXCELMENU, pInsDir + "OfficePWCom.exe ""%1""")
+        AddMenu(RKEY_EXCEL2003, RKEY_EXCELKEY, RKEY_EXCELMENU, """" + pInsDir + "OfficePWCom.exe"" ""%1""")
+        AddMenu(RKEY_EXCEL2007, RKEY_EXCELKEY, RKEY_EXCELMENU, """" + pInsDir + "OfficePWCom.exe"" ""%1""")
+        AddMenu(RKEY_EXCELMACRO, RKEY_EXCELKEY, RKEY_EXCELMENU, """" + pInsDir + "OfficePWCom.exe"" ""%1""")
 
         'PowerPointメニュー登録
-        AddMenu(RKEY_PP2003, RKEY_PPKEY, RKEY_PPMENU, pInsDir + "OfficePWCom.exe ""%1""")
-        AddMenu(RKEY_PP2007, RKEY_PPKEY, RKEY_PPMENU, pInsDir + "OfficePWCom.exe ""%1""")
-        AddMenu(RKEY_PPMACRO, RKEY_PPKEY, RKEY_PPMENU, pInsDir + "OfficePWCom.exe ""%1""")
+        AddMenu(RKEY_PP2003, RKEY_PPKEY, RKEY_PPMENU, """" + pInsDir + "OfficePWCom.exe"" ""%1""")
+        AddMenu(RKEY_PP2007, RKEY_PPKEY, RKEY_PPMENU, """" + pInsDir + "OfficePWCom.exe"" ""%1""")
+        AddMenu(RKEY_PPMACRO, RKEY_PPKEY, RKEY_PPMENU, """" + pInsDir + "OfficePWCom.exe"" ""%1""")
 
         'pdfメニュー登録
-        AddMenu(RKEY_PDF, RKEY_PDFKEY, RKEY_PDFMENU, pInsDir + "OfficePWCom.exe ""%1""")
+        AddMenu(RKEY_PDF, RKEY_PDFKEY, RKEY_PDFMENU, """" + pInsDir + "OfficePWCom.exe"" ""%1""")
 
         'zipメニュー登録
-        AddMenu(RKEY_ZIP, RKEY_ZIPKEY, RKEY_ZIPMENU, pInsDir + "OfficePWCom.exe ""%1""")
+        AddMenu(RKEY_ZIP, RKEY_ZIPKEY, RKEY_ZIPMENU, """" + pInsDir + "OfficePWCom.exe"" ""%1""")
 
         'フォルダメニュー登録
-        AddMenu(RKEY_DIRKEY, RKEY_DIRMENU, pInsDir + "OfficePWCom.exe ""%1""")
+        AddMenu(RKEY_DIRKEY, RKEY_DIRMENU, """" + pInsDir + "OfficePWCom.exe"" ""%1""")
 
         '親ディレクトリ存在しない場合は、作成する
         If Not System.IO.Directory.Exists(System.IO.Path.GetDirectoryName(xmlDir)) Then
@@ -164,9 +164,6 @@
 
         'インストールされたメニューのパス記録
         XmlSerialize(xmlDir, instMenuPath)
-
-        'アンインストールが行われるため親は明示的に終了させる
-        Environment.Exit(0)
     End Sub
 
     ''' <summary>
@@ -193,9 +190,6 @@
 
         'メニュー削除
         DeleteMenu()
-
-        'アンインストールが行われるため親は明示的に終了させる
-        Environment.Exit(0)
     End Sub
 
     'メニューの追加
@@ -240,6 +234,7 @@
                     ' NullReferenceException then sends the flow to the per-user UserChoice
                     ' lookup.
                     Dim value As String = regkextkey.GetValue("")
+                    regkextkey.Close()
 
                     '拡張子キーをオープン
                     '[HKEY_CLASSES_ROOT\.pdfファイルのプログラムID>]
@@ -279,6 +274,7 @@
 
                 '拡張子キーが存在しない場合　また zipの際にUserChoice側に登録してしまうと、送るメニューが潰れるため
                 If regkextkey Is Nothing Or ext = RKEY_ZIP Then
+                    If Not regkextkey Is Nothing Then regkextkey.Close()
                     '拡張子キーをオープン
                     '[HKEY_CLASSES_ROOT\.pptxファイルのプログラムID>]
                     regkextkey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(ext, True)
@@ -329,6 +325,7 @@
                     ' ZIP entries always go under HKEY_CLASSES_ROOT\CompressedFolder, whatever
                     ' ProgId was found.
                     If ext.Equals(RKEY_ZIP) Then
+                        If Not regextkey Is Nothing Then regextkey.Close()
                         regextkey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("CompressedFolder", True)
                     End If
 
@@ -366,7 +363,7 @@
                         End If
 
                         'shellキーが存在しない場合
-                        If regshellkey Is Nothing Then
+                        If regshellkey Is Nothing And Not bRegistry Then
                             '処理を終了する
                             Return 1
                         End If

@@ -20,10 +20,10 @@ Public Class CustumSetupSTDTests
     Public Sub InstallInJapaneseWritesTheMenusAndTheRecord()
         Host("/dir=/opt/OfficePw/ /langID=1041")
 
-        Assert.Equal("/opt/OfficePw/OfficePWCom.exe ""%1""", ValueOf(WORD_JP & "\command"))
+        Assert.Equal("""/opt/OfficePw/OfficePWCom.exe"" ""%1""", ValueOf(WORD_JP & "\command"))
         Assert.NotNull(ValueOf(ZIP_JP & "\command"))
         Assert.Equal("オフィス文書のパスワードを設定/解除(V5)...", ValueOf("Directory\shell\OfficePwV5"))
-        Assert.Equal("/opt/OfficePw/OfficePWCom.exe ""%1""", ValueOf("Directory\shell\OfficePwV5\command"))
+        Assert.Equal("""/opt/OfficePw/OfficePWCom.exe"" ""%1""", ValueOf("Directory\shell\OfficePwV5\command"))
         Assert.True(File.Exists(RecordFile))
     End Sub
 
@@ -35,7 +35,7 @@ Public Class CustumSetupSTDTests
 
         Assert.Null(ValueOf(WORD_JP))
         Assert.Null(ValueOf(ZIP_JP))
-        Assert.Equal("C:\OfficePw\OfficePWCom.exe ""%1""", ValueOf(WORD_EN & "\command"))
+        Assert.Equal("""C:\OfficePw\OfficePWCom.exe"" ""%1""", ValueOf(WORD_EN & "\command"))
         Assert.NotNull(ValueOf(EXCEL_EN & "\command"))
         Assert.Equal("Password of OFFICE document Set/Cancel(V5)...", ValueOf("Directory\shell\OfficePwV5"))
     End Sub
@@ -52,5 +52,22 @@ Public Class CustumSetupSTDTests
 
         Host("/u")
         Assert.Equal("open", ValueOf("Word.Document.12\shell\Open\command"))
+    End Sub
+
+    <Fact>
+    Public Sub InstallCreatesTheShellKeyThatCompressedFolderLacks()
+        Microsoft.Win32.Registry.ClassesRoot.DeleteSubKeyTree("CompressedFolder\shell")
+        Host("/dir=/opt/OfficePw/ /langID=1041")
+        Assert.Equal("""/opt/OfficePw/OfficePWCom.exe"" ""%1""", ValueOf(ZIP_JP & "\command"))
+    End Sub
+
+    <Fact>
+    Public Sub InstallAndUninstallReturnToTheInstaller()
+        Dim action As New CustumSetup_STD.CustumAction With {.Context = New Configuration.Install.InstallContext()}
+        action.Context.Parameters("dir") = "/opt/OfficePw/"
+        action.Install(New Hashtable())
+        Assert.NotNull(ValueOf(WORD_EN & "\command"))
+        action.Uninstall(Nothing)
+        Assert.Null(ValueOf(WORD_EN))
     End Sub
 End Class

@@ -128,7 +128,7 @@ namespace CustumSetup
             string _insDir = Context.Parameters["dir"];
 
             // A value ending in two backslashes has one removed, so "C:\App\\" becomes "C:\App\"
-            // and the command becomes "C:\App\OfficePWCom.exe "%1"".
+            // and the command becomes "C:\App\OfficePWCom.exe" "%1" (quotes included).
             if (Strings.Right(_insDir, 2) == @"\\")
             {
                 _insDir = Strings.Left(_insDir, _insDir.Length - 1);
@@ -162,28 +162,28 @@ namespace CustumSetup
             DeleteMenu();
 
             //Word
-            AddMenu(RKEY_WORD2003, RKEY_WORDKEY, RKEY_WORDMENU, pInsDir + @"OfficePWCom.exe ""%1""");
-            AddMenu(RKEY_WORD2007, RKEY_WORDKEY, RKEY_WORDMENU, pInsDir + @"OfficePWCom.exe ""%1""");
-            AddMenu(RKEY_WORDMACRO, RKEY_WORDKEY, RKEY_WORDMENU, pInsDir + @"OfficePWCom.exe ""%1""");
+            AddMenu(RKEY_WORD2003, RKEY_WORDKEY, RKEY_WORDMENU, "\"" + pInsDir + @"OfficePWCom.exe"" ""%1""");
+            AddMenu(RKEY_WORD2007, RKEY_WORDKEY, RKEY_WORDMENU, "\"" + pInsDir + @"OfficePWCom.exe"" ""%1""");
+            AddMenu(RKEY_WORDMACRO, RKEY_WORDKEY, RKEY_WORDMENU, "\"" + pInsDir + @"OfficePWCom.exe"" ""%1""");
 
             //Excel
-            AddMenu(RKEY_EXCEL2003, RKEY_EXCELKEY, RKEY_EXCELMENU, pInsDir + @"OfficePWCom.exe ""%1""");
-            AddMenu(RKEY_EXCEL2007, RKEY_EXCELKEY, RKEY_EXCELMENU, pInsDir + @"OfficePWCom.exe ""%1""");
-            AddMenu(RKEY_EXCELMACRO, RKEY_EXCELKEY, RKEY_EXCELMENU, pInsDir + @"OfficePWCom.exe ""%1""");
+            AddMenu(RKEY_EXCEL2003, RKEY_EXCELKEY, RKEY_EXCELMENU, "\"" + pInsDir + @"OfficePWCom.exe"" ""%1""");
+            AddMenu(RKEY_EXCEL2007, RKEY_EXCELKEY, RKEY_EXCELMENU, "\"" + pInsDir + @"OfficePWCom.exe"" ""%1""");
+            AddMenu(RKEY_EXCELMACRO, RKEY_EXCELKEY, RKEY_EXCELMENU, "\"" + pInsDir + @"OfficePWCom.exe"" ""%1""");
 
             //PowerPoint
-            AddMenu(RKEY_PP2003, RKEY_PPKEY, RKEY_PPMENU, pInsDir + @"OfficePWCom.exe ""%1""");
-            AddMenu(RKEY_PP2007, RKEY_PPKEY, RKEY_PPMENU, pInsDir + @"OfficePWCom.exe ""%1""");
-            AddMenu(RKEY_PPMACRO, RKEY_PPKEY, RKEY_PPMENU, pInsDir + @"OfficePWCom.exe ""%1""");
+            AddMenu(RKEY_PP2003, RKEY_PPKEY, RKEY_PPMENU, "\"" + pInsDir + @"OfficePWCom.exe"" ""%1""");
+            AddMenu(RKEY_PP2007, RKEY_PPKEY, RKEY_PPMENU, "\"" + pInsDir + @"OfficePWCom.exe"" ""%1""");
+            AddMenu(RKEY_PPMACRO, RKEY_PPKEY, RKEY_PPMENU, "\"" + pInsDir + @"OfficePWCom.exe"" ""%1""");
 
             //PDF
-            AddMenu(RKEY_PDF, RKEY_PDFKEY, RKEY_PDFMENU, pInsDir + @"OfficePWCom.exe ""%1""");
+            AddMenu(RKEY_PDF, RKEY_PDFKEY, RKEY_PDFMENU, "\"" + pInsDir + @"OfficePWCom.exe"" ""%1""");
 
             //ZIP
-            AddMenu(RKEY_ZIP, RKEY_ZIPKEY, RKEY_ZIPMENU, pInsDir + @"OfficePWCom.exe ""%1""");
+            AddMenu(RKEY_ZIP, RKEY_ZIPKEY, RKEY_ZIPMENU, "\"" + pInsDir + @"OfficePWCom.exe"" ""%1""");
 
             //Dir
-            AddMenu(RKEY_DIRKEY, RKEY_DIRMENU, pInsDir + @"OfficePWCom.exe ""%1""");
+            AddMenu(RKEY_DIRKEY, RKEY_DIRMENU, "\"" + pInsDir + @"OfficePWCom.exe"" ""%1""");
 
             //インストール内容をXMLファイルに格納しておく
             if (!Directory.Exists(System.IO.Path.GetDirectoryName(xmlDir)))
@@ -193,10 +193,6 @@ namespace CustumSetup
             // Overwrites any earlier record. If no entry was added, an empty array is written, and
             // a later DeleteMenu simply deletes the file.
             XmlSerialize(xmlDir, instMenuPath);
-
-            // Ends the process with exit code 0 as soon as the record is written, so nothing after
-            // this call runs in this process.
-            Environment.Exit(0);
         }
 
         /// <summary>
@@ -230,9 +226,6 @@ namespace CustumSetup
             // Only keys listed in the record file are deleted, so the menu texts chosen above do
             // not affect what is removed.
             DeleteMenu();
-
-            // Ends the process with exit code 0 straight after the keys are removed.
-            Environment.Exit(0);
         }
         #endregion
 
@@ -278,6 +271,7 @@ namespace CustumSetup
                         // NullReferenceException and the catch below falls back to the same lookup
                         // used for other extensions.
                         string pdfVarify = (string)Keyobj1.GetValue("");
+                        Keyobj1.Close();
                         // With Acrobat present, the ProgID comes from the default value of
                         // HKCR\.pdf, not from the user's UserChoice.
                         Keyobj1 = Registry.ClassesRoot.OpenSubKey(ext, true);
@@ -313,6 +307,7 @@ namespace CustumSetup
                     // ZIP always takes its ProgID from HKCR\.zip and never from UserChoice.
                     if (Keyobj1 == null || ext == RKEY_ZIP)
                     {
+                        if (Keyobj1 != null) Keyobj1.Close();
                         Keyobj1 = Registry.ClassesRoot.OpenSubKey(ext, true);
                         if (Keyobj1 == null)
                         {
@@ -360,6 +355,7 @@ namespace CustumSetup
                         // ProgID was found.
                         if (ext.Equals(RKEY_ZIP))
                         {
+                            if (Keyobj2 != null) Keyobj2.Close();
                             Keyobj2 = Registry.ClassesRoot.OpenSubKey("CompressedFolder", true);
                         }
 
@@ -402,7 +398,7 @@ namespace CustumSetup
                             {
                                 return 1;
                             }
-                            if (Keyobj3 == null)
+                            if (Keyobj3 == null && !NoErrorFlag)
                             {
                                 return 1;
                             }

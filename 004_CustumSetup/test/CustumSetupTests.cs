@@ -56,9 +56,9 @@ namespace CustumSetup.Tests
         {
             Host("/dir=/opt/OfficePw/ /langID=1041");
 
-            Assert.Equal("/opt/OfficePw/OfficePWCom.exe \"%1\"", ValueOf(WordJp + @"\command"));
+            Assert.Equal("\"/opt/OfficePw/OfficePWCom.exe\" \"%1\"", ValueOf(WordJp + @"\command"));
             Assert.Equal("オフィス文書のパスワードを設定/解除...", ValueOf(@"Directory\shell\OfficePw"));
-            Assert.Equal("/opt/OfficePw/OfficePWCom.exe \"%1\"", ValueOf(@"Directory\shell\OfficePw\command"));
+            Assert.Equal("\"/opt/OfficePw/OfficePWCom.exe\" \"%1\"", ValueOf(@"Directory\shell\OfficePw\command"));
             Assert.True(File.Exists(RecordFile));
         }
 
@@ -70,7 +70,7 @@ namespace CustumSetup.Tests
             Host(@"'/dir=C:\OfficePw\\'");
 
             Assert.Null(ValueOf(WordJp));
-            Assert.Equal("C:\\OfficePw\\OfficePWCom.exe \"%1\"", ValueOf(WordEn + @"\command"));
+            Assert.Equal("\"C:\\OfficePw\\OfficePWCom.exe\" \"%1\"", ValueOf(WordEn + @"\command"));
             Assert.NotNull(ValueOf(ZipEn + @"\command"));
             Assert.Equal("Password of OFFICE document Set/Cancel...", ValueOf(@"Directory\shell\OfficePw"));
         }
@@ -88,6 +88,17 @@ namespace CustumSetup.Tests
 
             Host("/u");
             Assert.Equal("open", ValueOf(@"Word.Document.12\shell\Open\command"));
+        }
+
+        [Fact]
+        public void InstallAndUninstallReturnToTheInstaller()
+        {
+            var action = new CustumAction { Context = new System.Configuration.Install.InstallContext() };
+            action.Context.Parameters["dir"] = "/opt/OfficePw/";
+            action.Install(new System.Collections.Hashtable());
+            Assert.NotNull(ValueOf(WordEn + @"\command"));
+            action.Uninstall(null);
+            Assert.Null(ValueOf(WordEn));
         }
     }
 }

@@ -42,11 +42,10 @@ Partial Public Class FM_Main
         ' Process.Start raises Win32Exception both when the file is missing and when the user
         ' refuses elevation. The file check below decides which message to show.
         Try
-            Dim contextProcess As Process = Process.Start(startInfo)
-
+            Using contextProcess As Process = Process.Start(startInfo)
+            End Using
         Catch ex As Win32Exception
-            If Not File.Exists(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(
-                    Process.GetCurrentProcess().MainModule.FileName), "AddContextMenu\AddContextMenu.exe")) Then
+            If Not File.Exists(startInfo.FileName) Then
                 MessageBox.Show(NotFound_txt, Title_txt, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Else
                 MessageBox.Show(NotAdmin_txt, Title_txt, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -76,11 +75,10 @@ Partial Public Class FM_Main
         startInfo.WindowStyle = ProcessWindowStyle.Hidden
 
         Try
-            Dim contextProcess As Process = Process.Start(startInfo)
-
+            Using contextProcess As Process = Process.Start(startInfo)
+            End Using
         Catch ex As Win32Exception
-            If Not File.Exists(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(
-                    Process.GetCurrentProcess().MainModule.FileName), "..\DeleteContextMenu\DeleteContextMenu.exe")) Then
+            If Not File.Exists(startInfo.FileName) Then
                 MessageBox.Show(NotFound_txt, Title_txt, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Else
                 MessageBox.Show(NotAdmin_txt, Title_txt, MessageBoxButtons.OK, MessageBoxIcon.Error)

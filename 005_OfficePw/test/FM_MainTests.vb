@@ -107,6 +107,30 @@ Public Class FM_MainTests
     End Sub
 
     <Fact>
+    Public Sub ToolsItemsTellAMissingProgramFromOneThatDoesNotStart()
+        Dim before = Environment.CurrentDirectory
+        Environment.CurrentDirectory = dir
+        ' Mono's message box keeps its text in the field msgbox_text.
+        Dim messages As New List(Of String)
+        Dim clickBoth = Sub()
+                            For Each menuItem In {form.コンテキストメニュー追加AToolStripMenuItem, form.コンテキストメニュー解除DToolStripMenuItem}
+                                WithDialog(AddressOf menuItem.PerformClick, Sub(box) messages.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box))))
+                            Next
+                        End Sub
+        Try
+            clickBoth()
+            ' There, but they do not start, as when the user refuses elevation.
+            IO.File.WriteAllText(Path.Combine(dir, "AddContextMenu.exe"), "")
+            IO.File.WriteAllText(Path.Combine(dir, "DeleteContextMenu.exe"), "")
+            clickBoth()
+        Finally
+            Environment.CurrentDirectory = before
+        End Try
+        Assert.Equal({OfficePw.My.Resources.Resource_en.NotFoundAddContextMenu, OfficePw.My.Resources.Resource_en.NotFoundDeleteContextMenu,
+                      OfficePw.My.Resources.Resource_en.NoUacAddContextMenu, OfficePw.My.Resources.Resource_en.NoUacDeleteContextMenu}, messages)
+    End Sub
+
+    <Fact>
     Public Sub HelpItemsOpenTheManualOfTheCultureAndTheSite()
         Dim browser = Path.Combine(dir, "browser")
         Recorder(browser, """$1""")

@@ -241,12 +241,12 @@ namespace CustumSetup
         /// <returns></returns>
         public object AddMenu(string ext, string key, string menukey, string com)
         {
-            bool NoErrorFlag = false;
-            RegistryKey Keyobj1 = null;
-            RegistryKey Keyobj2 = null;
-            RegistryKey Keyobj3 = null;
-            RegistryKey Keyobj4 = null;
-            RegistryKey Keyobj5 = null;
+            bool errorFlag = false;
+            RegistryKey extKey = null;
+            RegistryKey progIdKey = null;
+            RegistryKey shellKey = null;
+            RegistryKey verbKey = null;
+            RegistryKey commandKey = null;
 
             bool UserChoiceFlag = false;
             try
@@ -257,40 +257,37 @@ namespace CustumSetup
                 {
                     string temppath = @"SOFTWARE\Microsoft\Windows\CurrentVersion\App Paths\Acrobat.exe";
 
-                    Keyobj1 = Registry.LocalMachine.OpenSubKey(temppath);
-                    if (Keyobj1 == null)
+                    extKey = Registry.LocalMachine.OpenSubKey(temppath);
+                    if (extKey == null)
                     {
                         temppath = @"SOFTWARE\Microsoft\Windows\CurrentVersion\App Paths\AcroRd32.exe";
 
-                        Keyobj1 = Registry.LocalMachine.OpenSubKey(temppath);
+                        extKey = Registry.LocalMachine.OpenSubKey(temppath);
                     }
 
                     try
                     {
-                        // When neither App Paths key exists, Keyobj1 is null, so this throws
+                        // When neither App Paths key exists, extKey is null, so this throws
                         // NullReferenceException and the catch below falls back to the same lookup
                         // used for other extensions.
-                        string pdfVarify = (string)Keyobj1.GetValue("");
-                        Keyobj1.Close();
+                        extKey.GetValue("");
+                        extKey.Close();
                         // With Acrobat present, the ProgID comes from the default value of
                         // HKCR\.pdf, not from the user's UserChoice.
-                        Keyobj1 = Registry.ClassesRoot.OpenSubKey(ext, true);
-                        if (Keyobj1 == null)
+                        extKey = Registry.ClassesRoot.OpenSubKey(ext, true);
+                        if (extKey == null)
                             return 1;
                     }
-                    catch (NullReferenceException ex)
+                    catch (NullReferenceException)
                     {
-                        ProjectData.SetProjectError(ex);
-                        NullReferenceException err = ex;
                         // The per-user UserChoice key holds the ProgID of the program the user
                         // picked, which overrides the default value of the HKCR extension key.
-                        Keyobj1 = Registry.CurrentUser.OpenSubKey(@"SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\FileExts\" + ext + @"\UserChoice");
-                        if (Keyobj1 == null)
+                        extKey = Registry.CurrentUser.OpenSubKey(@"SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\FileExts\" + ext + @"\UserChoice");
+                        if (extKey == null)
                         {
-                            Keyobj1 = Registry.ClassesRoot.OpenSubKey(ext, true);
-                            if (Keyobj1 == null)
+                            extKey = Registry.ClassesRoot.OpenSubKey(ext, true);
+                            if (extKey == null)
                             {
-                                ProjectData.ClearProjectError();
                                 return 1;
                             }
                         }
@@ -298,18 +295,17 @@ namespace CustumSetup
                         {
                             UserChoiceFlag = true;
                         }
-                        ProjectData.ClearProjectError();
                     }
                 }
                 else
                 {
-                    Keyobj1 = Registry.CurrentUser.OpenSubKey(@"SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\FileExts\" + ext + @"\UserChoice");
+                    extKey = Registry.CurrentUser.OpenSubKey(@"SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\FileExts\" + ext + @"\UserChoice");
                     // ZIP always takes its ProgID from HKCR\.zip and never from UserChoice.
-                    if (Keyobj1 == null || ext == RKEY_ZIP)
+                    if (extKey == null || ext == RKEY_ZIP)
                     {
-                        if (Keyobj1 != null) Keyobj1.Close();
-                        Keyobj1 = Registry.ClassesRoot.OpenSubKey(ext, true);
-                        if (Keyobj1 == null)
+                        if (extKey != null) extKey.Close();
+                        extKey = Registry.ClassesRoot.OpenSubKey(ext, true);
+                        if (extKey == null)
                         {
                             return 1;
                         }
@@ -322,25 +318,22 @@ namespace CustumSetup
             }
             catch (UnauthorizedAccessException ex)
             {
-                ProjectData.SetProjectError(ex);
-                UnauthorizedAccessException err = ex;
-                Console.WriteLine("Error1 : " + err.Message);
-                ProjectData.ClearProjectError();
+                Console.WriteLine("Error1 : " + ex.Message);
                 return 1;
             }
 
-            if (!NoErrorFlag)
+            if (!errorFlag)
             {
                 string Keystr = "";
                 // UserChoice keeps the ProgID in its "ProgId" value, while an HKCR extension key
                 // keeps it in its default value.
                 if (UserChoiceFlag == true)
                 {
-                    Keystr = Conversions.ToString(Keyobj1.GetValue("ProgId"));
+                    Keystr = Conversions.ToString(extKey.GetValue("ProgId"));
                 }
                 else
                 {
-                    Keystr = Conversions.ToString(Keyobj1.GetValue(""));
+                    Keystr = Conversions.ToString(extKey.GetValue(""));
                 }
 
                 // With no ProgID there is no class key to extend, so nothing is written and 0 is
@@ -349,83 +342,71 @@ namespace CustumSetup
                 {
                     try
                     {
-                        Keyobj2 = Registry.ClassesRoot.OpenSubKey(Keystr, true);
+                        progIdKey = Registry.ClassesRoot.OpenSubKey(Keystr, true);
 
                         // For ZIP the verb always goes under HKCR\CompressedFolder, whatever
                         // ProgID was found.
                         if (ext.Equals(RKEY_ZIP))
                         {
-                            if (Keyobj2 != null) Keyobj2.Close();
-                            Keyobj2 = Registry.ClassesRoot.OpenSubKey("CompressedFolder", true);
+                            if (progIdKey != null) progIdKey.Close();
+                            progIdKey = Registry.ClassesRoot.OpenSubKey("CompressedFolder", true);
                         }
 
-                        if (Keyobj2 == null)
+                        if (progIdKey == null)
                         {
                             return 1;
                         }
                     }
                     catch (UnauthorizedAccessException ex)
                     {
-                        ProjectData.SetProjectError(ex);
-                        UnauthorizedAccessException err = ex;
-                        Console.WriteLine("Error2 : " + err.Message);
+                        Console.WriteLine("Error2 : " + ex.Message);
                         System.Threading.Thread.Sleep(WAITTIME);
-                        NoErrorFlag = true;
-                        ProjectData.ClearProjectError();
+                        errorFlag = true;
                     }
                     catch (NullReferenceException ex)
                     {
-                        ProjectData.SetProjectError(ex);
-                        NullReferenceException err = ex;
-                        Console.WriteLine("Error2 : " + err.Message);
+                        Console.WriteLine("Error2 : " + ex.Message);
                         System.Threading.Thread.Sleep(WAITTIME);
-                        NoErrorFlag = true;
-                        ProjectData.ClearProjectError();
+                        errorFlag = true;
                     }
 
-                    if (!NoErrorFlag)
+                    if (!errorFlag)
                     {
                         try
                         {
-                            Keyobj3 = Keyobj2.OpenSubKey("shell", true);
+                            shellKey = progIdKey.OpenSubKey("shell", true);
                             // A missing shell key is created only for ZIP. For other types a
                             // missing shell key means nothing is added and 1 is returned.
-                            if (ext.Equals(RKEY_ZIP) & Information.IsNothing(Keyobj3))
+                            if (ext.Equals(RKEY_ZIP) && shellKey == null)
                             {
-                                NoErrorFlag = true;
+                                errorFlag = true;
                             }
-                            else if (!ext.Equals(RKEY_ZIP) & Information.IsNothing(Keyobj3))
+                            else if (!ext.Equals(RKEY_ZIP) && shellKey == null)
                             {
                                 return 1;
                             }
-                            if (Keyobj3 == null && !NoErrorFlag)
+                            if (shellKey == null && !errorFlag)
                             {
                                 return 1;
                             }
                         }
                         catch (UnauthorizedAccessException ex)
                         {
-                            ProjectData.SetProjectError(ex);
-                            UnauthorizedAccessException err = ex;
-                            Console.WriteLine("Error3 : " + err.Message);
+                            Console.WriteLine("Error3 : " + ex.Message);
                             System.Threading.Thread.Sleep(WAITTIME);
-                            NoErrorFlag = true;
-                            ProjectData.ClearProjectError();
+                            errorFlag = true;
                         }
                         catch (NullReferenceException ex)
                         {
-                            ProjectData.SetProjectError(ex);
-                            NullReferenceException err = ex;
-                            Console.WriteLine("Error3 : " + err.Message);
+                            Console.WriteLine("Error3 : " + ex.Message);
                             System.Threading.Thread.Sleep(WAITTIME);
-                            NoErrorFlag = false;
-                            ProjectData.ClearProjectError();
+                            errorFlag = false;
                         }
 
-                        if (NoErrorFlag)
+                        if (errorFlag)
                         {
-                            Keyobj3 = Keyobj2.CreateSubKey("shell", RegistryKeyPermissionCheck.ReadWriteSubTree);
-                            if (Keyobj3 == null)
+                            shellKey = progIdKey.CreateSubKey("shell", RegistryKeyPermissionCheck.ReadWriteSubTree);
+                            if (shellKey == null)
                             {
                                 return 1;
                             }
@@ -434,49 +415,43 @@ namespace CustumSetup
                         {
                             // The subkey name is the visible menu text, so it differs by language;
                             // uninstall therefore removes keys by the recorded path, not by text.
-                            Keyobj4 = Keyobj3.CreateSubKey(menukey, RegistryKeyPermissionCheck.ReadWriteSubTree);
-                            if (Keyobj4 == null)
+                            verbKey = shellKey.CreateSubKey(menukey, RegistryKeyPermissionCheck.ReadWriteSubTree);
+                            if (verbKey == null)
                             {
                                 return 1;
                             }
 
                             //インストール情報（メニューキー）をハッシュテーブルへ格納
-                            instMenuPath.Add(ext, Keyobj4.Name);
+                            instMenuPath.Add(ext, verbKey.Name);
 
-                            Keyobj5 = Keyobj4.CreateSubKey("command", RegistryKeyPermissionCheck.ReadWriteSubTree);
-                            if (Keyobj5 == null)
+                            commandKey = verbKey.CreateSubKey("command", RegistryKeyPermissionCheck.ReadWriteSubTree);
+                            if (commandKey == null)
                             {
                                 return 1;
                             }
-                            Keyobj5.SetValue("", com);
+                            commandKey.SetValue("", com);
                         }
                         catch (UnauthorizedAccessException ex)
                         {
-                            ProjectData.SetProjectError(ex);
-                            UnauthorizedAccessException err = ex;
-                            Console.WriteLine("Error4 : " + err.Message);
-                            NoErrorFlag = true;
+                            Console.WriteLine("Error4 : " + ex.Message);
+                            errorFlag = true;
                             System.Threading.Thread.Sleep(WAITTIME);
-                            ProjectData.ClearProjectError();
                         }
                         catch (NullReferenceException ex)
                         {
-                            ProjectData.SetProjectError(ex);
-                            NullReferenceException err = ex;
-                            Console.WriteLine("Error4 : " + err.Message);
-                            NoErrorFlag = true;
+                            Console.WriteLine("Error4 : " + ex.Message);
+                            errorFlag = true;
                             System.Threading.Thread.Sleep(WAITTIME);
-                            ProjectData.ClearProjectError();
                         }
-                        // Keys are closed from innermost to outermost. Keyobj2 is always non-null
-                        // here, because a null Keyobj2 has already returned.
-                        if (Keyobj5 != null) Keyobj5.Close();
-                        if (Keyobj4 != null) Keyobj4.Close();
-                        if (Keyobj3 != null) Keyobj3.Close();
-                        Keyobj2.Close();
+                        // Keys are closed from innermost to outermost. progIdKey is always non-null
+                        // here, because a null progIdKey has already returned.
+                        if (commandKey != null) commandKey.Close();
+                        if (verbKey != null) verbKey.Close();
+                        if (shellKey != null) shellKey.Close();
+                        progIdKey.Close();
                     }
                 }
-                Keyobj1.Close();
+                extKey.Close();
             }
             return 0;
         }
@@ -490,89 +465,74 @@ namespace CustumSetup
         /// <returns></returns>
         public object AddMenu(string key, string menukey, string com)
         {
-            bool NoErrorFlag = false;
-            RegistryKey Keyobj1 = null;
-            RegistryKey Keyobj2 = null;
-            RegistryKey Keyobj3 = null;
-            RegistryKey Keyobj4 = null;
+            bool errorFlag = false;
+            RegistryKey dirKey = null;
+            RegistryKey shellKey = null;
+            RegistryKey verbKey = null;
+            RegistryKey commandKey = null;
             try
             {
-                Keyobj1 = Registry.ClassesRoot.OpenSubKey(key, true);
+                dirKey = Registry.ClassesRoot.OpenSubKey(key, true);
             }
             catch (UnauthorizedAccessException ex)
             {
-                ProjectData.SetProjectError(ex);
-                UnauthorizedAccessException err = ex;
-                Console.WriteLine("Error2 : " + err.Message);
+                Console.WriteLine("Error2 : " + ex.Message);
                 System.Threading.Thread.Sleep(WAITTIME);
-                NoErrorFlag = true;
-                ProjectData.ClearProjectError();
+                errorFlag = true;
             }
             catch (NullReferenceException ex)
             {
-                ProjectData.SetProjectError(ex);
-                NullReferenceException err = ex;
-                Console.WriteLine("Error2 : " + err.Message);
+                Console.WriteLine("Error2 : " + ex.Message);
                 System.Threading.Thread.Sleep(WAITTIME);
-                NoErrorFlag = true;
-                ProjectData.ClearProjectError();
+                errorFlag = true;
             }
 
-            if (!NoErrorFlag)
+            if (!errorFlag)
             {
                 try
                 {
-                    Keyobj2 = Keyobj1.OpenSubKey("shell", true);
+                    shellKey = dirKey.OpenSubKey("shell", true);
                 }
                 catch (UnauthorizedAccessException ex)
                 {
-                    ProjectData.SetProjectError(ex);
-                    UnauthorizedAccessException err = ex;
-                    Console.WriteLine("Error3 : " + err.Message);
+                    Console.WriteLine("Error3 : " + ex.Message);
                     System.Threading.Thread.Sleep(WAITTIME);
-                    NoErrorFlag = true;
-                    ProjectData.ClearProjectError();
+                    errorFlag = true;
                 }
                 // The shell key is created only after opening it was refused.
-                if (NoErrorFlag)
+                if (errorFlag)
                 {
-                    Keyobj2 = Keyobj1.CreateSubKey("shell", RegistryKeyPermissionCheck.ReadWriteSubTree);
+                    shellKey = dirKey.CreateSubKey("shell", RegistryKeyPermissionCheck.ReadWriteSubTree);
                 }
                 try
                 {
-                    Keyobj3 = Keyobj2.CreateSubKey(RKEY_DIRTITLE, RegistryKeyPermissionCheck.ReadWriteSubTree);
-                    Keyobj3.SetValue("", menukey);
+                    verbKey = shellKey.CreateSubKey(RKEY_DIRTITLE, RegistryKeyPermissionCheck.ReadWriteSubTree);
+                    verbKey.SetValue("", menukey);
                     // Recorded under the fixed key "directory" for removal on uninstall.
-                    instMenuPath.Add("directory", Keyobj3.Name);
+                    instMenuPath.Add("directory", verbKey.Name);
 
-                    Keyobj4 = Keyobj3.CreateSubKey("command", RegistryKeyPermissionCheck.ReadWriteSubTree);
-                    Keyobj4.SetValue("", com);
+                    commandKey = verbKey.CreateSubKey("command", RegistryKeyPermissionCheck.ReadWriteSubTree);
+                    commandKey.SetValue("", com);
                 }
                 catch (UnauthorizedAccessException ex)
                 {
-                    ProjectData.SetProjectError(ex);
-                    UnauthorizedAccessException err = ex;
-                    Console.WriteLine("Error4 : " + err.Message);
-                    NoErrorFlag = true;
+                    Console.WriteLine("Error4 : " + ex.Message);
+                    errorFlag = true;
                     System.Threading.Thread.Sleep(WAITTIME);
-                    ProjectData.ClearProjectError();
                 }
                 catch (NullReferenceException ex)
                 {
-                    ProjectData.SetProjectError(ex);
-                    NullReferenceException err = ex;
-                    Console.WriteLine("Error4 : " + err.Message);
-                    NoErrorFlag = true;
+                    Console.WriteLine("Error4 : " + ex.Message);
+                    errorFlag = true;
                     System.Threading.Thread.Sleep(WAITTIME);
-                    ProjectData.ClearProjectError();
                 }
 
-                if (Keyobj4 != null) Keyobj4.Close();
-                if (Keyobj3 != null) Keyobj3.Close();
-                if (Keyobj2 != null) Keyobj2.Close();
-                if (Keyobj1 != null)
+                if (commandKey != null) commandKey.Close();
+                if (verbKey != null) verbKey.Close();
+                if (shellKey != null) shellKey.Close();
+                if (dirKey != null)
                 {
-                    Keyobj1.Close();
+                    dirKey.Close();
                 }
             }
 
@@ -592,9 +552,8 @@ namespace CustumSetup
             }
 
             //シリアライズしたメニューの情報をEntryオブジェクトで取得する
-            foreach (System.Object obj in XmlDeserialize(xmlDir))
+            foreach (DictionaryEntry entry in XmlDeserialize(xmlDir))
             {
-                var entry = (DictionaryEntry)obj;
                 string val = Conversions.ToString(entry.Value); //エントリ内のバリューを文字列で取得する
 
                 //雑にレジストリ削除実行
@@ -611,11 +570,8 @@ namespace CustumSetup
                         Registry.CurrentUser.DeleteSubKeyTree(System.Text.RegularExpressions.Regex.Replace(val, @"HKEY_CURRENT_USER\\", "", System.Text.RegularExpressions.RegexOptions.Singleline));
                     }
                 }
-                catch (ArgumentException ex)
+                catch (ArgumentException)
                 {
-                    ProjectData.SetProjectError(ex);
-                    ArgumentException ignore = ex;
-                    ProjectData.ClearProjectError();
                 }
             }
             // Deleted only after every entry has been tried, so entries already gone do not block
@@ -635,7 +591,7 @@ namespace CustumSetup
         /// <returns>変換後のディクショナリ配列</returns>
         public DictionaryEntry[] ConvertHashtableToArray(Hashtable ht)
         {
-            var array = new DictionaryEntry[ht.Count - 1 + 1];
+            var array = new DictionaryEntry[ht.Count];
 
             var arrayIndex = 0;
             foreach (DictionaryEntry entry in ht)

@@ -195,12 +195,12 @@
     'メニューの追加
     Function AddMenu(ByVal ext As String, ByVal key As String, ByVal menukey As String, ByVal com As String)
         'メニューを登録する
-        Dim bRegistry = False
+        Dim bError = False
         ' Finds the ProgId of ext and adds shell\menukey\command under its class key. Returns 1
         ' when a needed key is missing or access to the extension key is denied. Returns 0 on
         ' success and also after a logged error in the later steps.
         Dim regkextkey As Microsoft.Win32.RegistryKey = Nothing                         '拡張キー
-        Dim regextkey As Microsoft.Win32.RegistryKey = Nothing                          '拡張子キー
+        Dim regprogidkey As Microsoft.Win32.RegistryKey = Nothing                       'プログラムIDキー
         Dim regshellkey As Microsoft.Win32.RegistryKey = Nothing                        'shellキー
         Dim regmenukey As Microsoft.Win32.RegistryKey = Nothing                         'menukeyキー
         Dim regcmdkey As Microsoft.Win32.RegistryKey = Nothing                          'cmdキー
@@ -233,7 +233,7 @@
                     ' When neither App Paths key exists, regkextkey is Nothing here. The
                     ' NullReferenceException then sends the flow to the per-user UserChoice
                     ' lookup.
-                    Dim value As String = regkextkey.GetValue("")
+                    regkextkey.GetValue("")
                     regkextkey.Close()
 
                     '拡張子キーをオープン
@@ -296,7 +296,7 @@
             Return 1
         End Try
 
-        If Not bRegistry Then
+        If Not bError Then
             'REFINE追加
             '.docxでファイル形式を含む場合WWに割り当てられたプログラムIDをWOW以下にも登録
             'WW+.docxでファイル形式を含む
@@ -321,64 +321,64 @@
                     'ファイルのプログラムIDをオープン
                     '[HKEY_CLASSES_ROOT\ファイルのプログラムID]
                     '"ProgID"か既定のキーバリュー取得
-                    regextkey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(value, True)
+                    regprogidkey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(value, True)
                     ' ZIP entries always go under HKEY_CLASSES_ROOT\CompressedFolder, whatever
                     ' ProgId was found.
                     If ext.Equals(RKEY_ZIP) Then
-                        If Not regextkey Is Nothing Then regextkey.Close()
-                        regextkey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("CompressedFolder", True)
+                        If Not regprogidkey Is Nothing Then regprogidkey.Close()
+                        regprogidkey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("CompressedFolder", True)
                     End If
 
                     'プログラムIDキーが存在しない場合
-                    If regextkey Is Nothing Then
+                    If regprogidkey Is Nothing Then
                         '処理を終了する
                         Return 1
                     End If
                 Catch ue As UnauthorizedAccessException
-                    ' bRegistry = True skips the remaining steps for this extension, and the
+                    ' bError = True skips the remaining steps for this extension, and the
                     ' function still returns 0.
                     Console.WriteLine("Error2 : " + ue.Message)
                     System.Threading.Thread.Sleep(WAITTIME)
-                    bRegistry = True
+                    bError = True
                 Catch np As NullReferenceException
                     Console.WriteLine("Error2 : " + np.Message)
                     System.Threading.Thread.Sleep(WAITTIME)
-                    bRegistry = True
+                    bError = True
                 End Try
 
-                If Not bRegistry Then
+                If Not bError Then
                     Try 'REFINE 修正 WOW6432Node以下にアプリケーションのキーエントリーがある場合
                         'shellサブキーをオープン
                         '[HKEY_CLASSES_ROOT\ファイルのプログラムID\shell]
-                        regshellkey = regextkey.OpenSubKey("shell", True)
+                        regshellkey = regprogidkey.OpenSubKey("shell", True)
                         'zipは特殊処理要
                         If ext.Equals(RKEY_ZIP) And IsNothing(regshellkey) Then
                             '早期終了
                             'shellキーが存在しない場合あり
                             '直後にcreatesubkeyあり
-                            bRegistry = True
+                            bError = True
                         ElseIf ext.Equals(RKEY_ZIP) = False And IsNothing(regshellkey) Then
                             '処理を終了する
                             Return 1
                         End If
 
                         'shellキーが存在しない場合
-                        If regshellkey Is Nothing And Not bRegistry Then
+                        If regshellkey Is Nothing And Not bError Then
                             '処理を終了する
                             Return 1
                         End If
                     Catch ue As UnauthorizedAccessException
                         Console.WriteLine("Error3 : " + ue.Message)
                         System.Threading.Thread.Sleep(WAITTIME)
-                        bRegistry = True
+                        bError = True
                     Catch np As NullReferenceException
                         Console.WriteLine("Error3 : " + np.Message)
                         System.Threading.Thread.Sleep(WAITTIME)
-                        bRegistry = False
+                        bError = False
                     End Try
-                    If bRegistry Then
+                    If bError Then
                         'zipのshellキーが存在しない場合は作成する
-                        regshellkey = regextkey.CreateSubKey("shell", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree)
+                        regshellkey = regprogidkey.CreateSubKey("shell", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree)
                         'shellキーが存在しない場合
                         If regshellkey Is Nothing Then
                             '処理を終了する
@@ -421,11 +421,11 @@
                         regcmdkey.SetValue("", com)
                     Catch ue As UnauthorizedAccessException
                         Console.WriteLine("Error4 : " + ue.Message)
-                        bRegistry = True
+                        bError = True
                         System.Threading.Thread.Sleep(WAITTIME)
                     Catch np As NullReferenceException
                         Console.WriteLine("Error4 : " + np.Message)
-                        bRegistry = True
+                        bError = True
                         System.Threading.Thread.Sleep(WAITTIME)
                     End Try
 
@@ -442,7 +442,7 @@
                         regshellkey.Close()
                     End If
                     'ファイルのプログラムIDをクローズ
-                    regextkey.Close()
+                    regprogidkey.Close()
                 End If
             End If
             '拡張子キーをクローズ
@@ -455,7 +455,7 @@
     'メニューの追加
     Function AddMenu(ByVal key As String, ByVal menukey As String, ByVal com As String)
         'メニューを登録する
-        Dim bRegistry = False
+        Dim bError = False
         ' Adds the folder entry under HKEY_CLASSES_ROOT\key\shell\OfficePwV5 with menukey as its
         ' displayed text. Always returns 0; errors are only logged.
         Dim regkextkey As Microsoft.Win32.RegistryKey = Nothing                         '拡張キー
@@ -471,14 +471,14 @@
         Catch ue As UnauthorizedAccessException
             Console.WriteLine("Error2 : " + ue.Message)
             System.Threading.Thread.Sleep(WAITTIME)
-            bRegistry = True
+            bError = True
         Catch np As NullReferenceException
             Console.WriteLine("Error2 : " + np.Message)
             System.Threading.Thread.Sleep(WAITTIME)
-            bRegistry = True
+            bError = True
         End Try
 
-        If Not bRegistry Then
+        If Not bError Then
 
             Try
                 'shellサブキーをオープン
@@ -487,11 +487,11 @@
             Catch ue As UnauthorizedAccessException
                 Console.WriteLine("Error3 : " + ue.Message)
                 System.Threading.Thread.Sleep(WAITTIME)
-                bRegistry = True
+                bError = True
             End Try
 
             'shellキーを開けない場合は作成する
-            If bRegistry Then
+            If bError Then
                 ' Reached only when opening shell was denied. CreateSubKey opens or creates it
                 ' with write access.
                 regshellkey = regkextkey.CreateSubKey("shell", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree)
@@ -520,11 +520,11 @@
                 regcmdkey.SetValue("", com)
             Catch ue As UnauthorizedAccessException
                 Console.WriteLine("Error4 : " + ue.Message)
-                bRegistry = True
+                bError = True
                 System.Threading.Thread.Sleep(WAITTIME)
             Catch np As NullReferenceException
                 Console.WriteLine("Error4 : " + np.Message)
-                bRegistry = True
+                bError = True
                 System.Threading.Thread.Sleep(WAITTIME)
             End Try
 
@@ -561,8 +561,7 @@
         Else
 
             '保持していたメニューパスでレジストリをオープンする
-            For Each para In XmlDeserialize(xmlDir)
-                Dim paraentry As DictionaryEntry = CType(para, DictionaryEntry)
+            For Each paraentry As DictionaryEntry In XmlDeserialize(xmlDir)
                 Dim path As String = paraentry.Value
                 Try
                     ' Any path not under HKEY_CLASSES_ROOT is treated as HKEY_CURRENT_USER.
@@ -593,11 +592,10 @@
         Dim ary(ht.Count - 1) As DictionaryEntry
 
         Dim i As Integer = 0
-        For Each para In ht
-            Dim paraentry As DictionaryEntry = CType(para, DictionaryEntry)
+        For Each paraentry As DictionaryEntry In ht
             ary(i) = paraentry
             i += 1
-        Next para
+        Next paraentry
 
         Return ary
     End Function

@@ -166,13 +166,13 @@ Module MdMain
     ''' </summary>
     Public Function AddMenu(ByVal ext As String, ByVal key As String, ByVal menukey As String, ByVal com As String)
 
-        Dim sunigiri As Boolean = False
+        Dim errorFlag As Boolean = False
         Dim keyRef As Microsoft.Win32.RegistryKey = Nothing
-        Dim kakuchim As Microsoft.Win32.RegistryKey = Nothing
+        Dim progIdKey As Microsoft.Win32.RegistryKey = Nothing
         Dim shellKey As Microsoft.Win32.RegistryKey = Nothing
         Dim menukeyobj As Microsoft.Win32.RegistryKey = Nothing
         Dim commandKey As Microsoft.Win32.RegistryKey = Nothing
-        Dim flg As Boolean = False
+        Dim userChoice As Boolean = False
 
         Try
             ' For PDF, the HKCR association is used only when App Paths lists Acrobat.exe or
@@ -187,7 +187,7 @@ Module MdMain
                 End If
                 '拡張子に紐づけたいメニュー拡張子の取得 (pdf)
                 Try
-                    Dim pdfInsDir As String = DirectCast(keyRef.GetValue(""), String)
+                    keyRef.GetValue("")
                     keyRef.Close()
                     keyRef = Registry.ClassesRoot.OpenSubKey(ext, True)
                     If keyRef Is Nothing Then
@@ -201,7 +201,7 @@ Module MdMain
                             Return 1
                         End If
                     Else
-                        flg = True
+                        userChoice = True
                     End If
                 End Try
             Else
@@ -215,7 +215,7 @@ Module MdMain
                         Return 1
                     End If
                 Else
-                    flg = True
+                    userChoice = True
                 End If
             End If
 
@@ -223,14 +223,13 @@ Module MdMain
             Console.WriteLine("Error1 : " & ex.Message)
             Return 1
         End Try
-        If Not sunigiri Then
+        If Not errorFlag Then
 
-            Dim keys = keyRef.GetSubKeyNames
             Dim targetKey As String = ""
 
             ' A UserChoice key holds the class in its ProgId value, while HKCR\<ext> holds it in
             ' its default value.
-            If flg Then
+            If userChoice Then
                 targetKey = keyRef.GetValue("ProgId")
             Else
                 targetKey = keyRef.GetValue("")
@@ -241,66 +240,66 @@ Module MdMain
 
                 Try
 
-                    kakuchim = Registry.ClassesRoot.OpenSubKey(targetKey, True)
+                    progIdKey = Registry.ClassesRoot.OpenSubKey(targetKey, True)
                     ' ZIP entries are attached to CompressedFolder, the shell's built-in ZIP
                     ' folder class, whatever the extension's ProgId is.
                     If ext.Equals(RKEY_ZIP) Then
-                        If Not kakuchim Is Nothing Then kakuchim.Close()
-                        kakuchim = Registry.ClassesRoot.OpenSubKey("CompressedFolder", True)
+                        If Not progIdKey Is Nothing Then progIdKey.Close()
+                        progIdKey = Registry.ClassesRoot.OpenSubKey("CompressedFolder", True)
                     End If
-                    If kakuchim Is Nothing Then
+                    If progIdKey Is Nothing Then
                         Return 1
                     End If
                 Catch ex As UnauthorizedAccessException
                     Console.WriteLine("Error2 : " & ex.Message & targetKey)
                     Threading.Thread.Sleep(WAITTIME)
-                    sunigiri = True
+                    errorFlag = True
                 Catch ex As NullReferenceException
                     Console.WriteLine("Error3 : " & ex.Message & targetKey)
                     Threading.Thread.Sleep(WAITTIME)
-                    sunigiri = True
+                    errorFlag = True
                 Catch ex As ArgumentException
                     Console.WriteLine("Error4 : " & ex.Message & targetKey)
                     Threading.Thread.Sleep(WAITTIME)
-                    sunigiri = True
+                    errorFlag = True
                 Catch se As Security.SecurityException
                     Console.WriteLine("SecurityError : " & se.Message & targetKey)
                     Threading.Thread.Sleep(WAITTIME)
-                    sunigiri = True
+                    errorFlag = True
                 End Try
-                If Not sunigiri Then
+                If Not errorFlag Then
 
                     Try
-                        shellKey = kakuchim.OpenSubKey("shell", True)
+                        shellKey = progIdKey.OpenSubKey("shell", True)
                         If ext.Equals(RKEY_ZIP) And IsNothing(shellKey) Then
-                            sunigiri = True
+                            errorFlag = True
                         ElseIf Not ext.Equals(RKEY_ZIP) And IsNothing(shellKey) Then
                             Return 1
                         End If
 
-                        If shellKey Is Nothing And Not sunigiri Then
+                        If shellKey Is Nothing And Not errorFlag Then
                             Return 1
                         End If
                     Catch ex As UnauthorizedAccessException
                         Console.WriteLine("Error5 : " & ex.Message & "shell")
                         Threading.Thread.Sleep(WAITTIME)
-                        sunigiri = True
+                        errorFlag = True
                     Catch ex As NullReferenceException
                         Console.WriteLine("Error6 : " & ex.Message & "shell")
                         Threading.Thread.Sleep(WAITTIME)
-                        sunigiri = False
+                        errorFlag = False
                     Catch ex As ArgumentException
                         Console.WriteLine("Error7 : " & ex.Message & "shell")
                         Threading.Thread.Sleep(WAITTIME)
-                        sunigiri = False
+                        errorFlag = False
                     Catch se As Security.SecurityException
                         Console.WriteLine("SecurityError : " & se.Message & "shell")
                         Threading.Thread.Sleep(WAITTIME)
-                        sunigiri = False
+                        errorFlag = False
                     End Try
                     Try
-                        If sunigiri Then
-                            shellKey = kakuchim.CreateSubKey("shell", RegistryKeyPermissionCheck.ReadWriteSubTree)
+                        If errorFlag Then
+                            shellKey = progIdKey.CreateSubKey("shell", RegistryKeyPermissionCheck.ReadWriteSubTree)
                             If shellKey Is Nothing Then
                                 Return 1
                             End If
@@ -332,19 +331,19 @@ Module MdMain
                         commandKey.SetValue("", com)
                     Catch ex As UnauthorizedAccessException
                         Console.WriteLine("Error8 : " & ex.Message)
-                        sunigiri = True
+                        errorFlag = True
                         System.Threading.Thread.Sleep(WAITTIME)
                     Catch ex As NullReferenceException
                         Console.WriteLine("Error9 : " & ex.Message)
-                        sunigiri = True
+                        errorFlag = True
                         System.Threading.Thread.Sleep(WAITTIME)
                     Catch ex As ArgumentException
                         Console.WriteLine("Error10 : " & ex.Message)
-                        sunigiri = True
+                        errorFlag = True
                         System.Threading.Thread.Sleep(WAITTIME)
                     Catch se As Security.SecurityException
                         Console.WriteLine("SecurityError : " & se.Message)
-                        sunigiri = True
+                        errorFlag = True
                         System.Threading.Thread.Sleep(WAITTIME)
                     End Try
                     ' Keys are closed in the reverse of the order they were opened.
@@ -357,8 +356,8 @@ Module MdMain
                     If Not shellKey Is Nothing Then
                         shellKey.Close()
                     End If
-                    If Not kakuchim Is Nothing Then
-                        kakuchim.Close()
+                    If Not progIdKey Is Nothing Then
+                        progIdKey.Close()
                     End If
 
                 End If
@@ -374,7 +373,7 @@ Module MdMain
     ''' default value. The recorded path therefore stays the same across languages.
     ''' </summary>
     Public Function AddMenu(ByVal key As String, ByVal menukey As String, ByVal com As String)
-        Dim sunigiri As Boolean = False
+        Dim errorFlag As Boolean = False
 
         Dim regkey As Microsoft.Win32.RegistryKey = Nothing
         Dim shellKey As Microsoft.Win32.RegistryKey = Nothing
@@ -387,18 +386,18 @@ Module MdMain
         Catch ex As UnauthorizedAccessException
             Console.WriteLine("Error11 : " & ex.Message)
             System.Threading.Thread.Sleep(WAITTIME)
-            sunigiri = True
+            errorFlag = True
         End Try
-        If Not sunigiri Then
+        If Not errorFlag Then
             Try
 
                 shellKey = regkey.OpenSubKey("shell", True)
             Catch ex As UnauthorizedAccessException
                 Console.WriteLine("Error12 : " & ex.Message)
                 System.Threading.Thread.Sleep(WAITTIME)
-                sunigiri = True
+                errorFlag = True
             End Try
-            If sunigiri Then
+            If errorFlag Then
                 shellKey = regkey.CreateSubKey("shell", RegistryKeyPermissionCheck.ReadWriteSubTree)
             End If
 
@@ -413,7 +412,7 @@ Module MdMain
                 commandKey.SetValue("", com)
             Catch ex As UnauthorizedAccessException
                 Console.WriteLine("Error13 : " & ex.Message)
-                sunigiri = True
+                errorFlag = True
                 System.Threading.Thread.Sleep(WAITTIME)
             End Try
             If Not commandKey Is Nothing Then

@@ -74,7 +74,7 @@ Module MdMain
         ' console message stays readable.
         If IsUserAnAdmin() = False Then
             Console.WriteLine(UserAnAdmin)
-            System.Threading.Thread.Sleep(2000)
+            System.Threading.Thread.Sleep(WAITTIME)
             Environment.Exit(1)
         End If
         'レジストリ削除開始
@@ -132,15 +132,15 @@ Module MdMain
                     rkeyApp = Registry.ClassesRoot.OpenSubKey(appset, True)
                 Catch ex As System.UnauthorizedAccessException
                     Console.WriteLine("Error2 : " & ex.Message & appset)
-                    System.Threading.Thread.Sleep(2000)
+                    System.Threading.Thread.Sleep(WAITTIME)
                     err = True
                 Catch ex As ArgumentException
                     Console.WriteLine("Error3 : " & ex.Message & appset)
-                    System.Threading.Thread.Sleep(2000)
+                    System.Threading.Thread.Sleep(WAITTIME)
                     err = True
                 Catch ex As NullReferenceException
                     Console.WriteLine("Error4 : " & ex.Message & appset)
-                    System.Threading.Thread.Sleep(2000)
+                    System.Threading.Thread.Sleep(WAITTIME)
                     err = True
                 End Try
 
@@ -153,15 +153,15 @@ Module MdMain
                     Catch ex As System.UnauthorizedAccessException
                         Console.WriteLine("Error5 : " & ex.Message & "shell\" & menukey)
                         err = True
-                        System.Threading.Thread.Sleep(2000)
+                        System.Threading.Thread.Sleep(WAITTIME)
                     Catch ex As ArgumentException
                         Console.WriteLine("Error6 : " & ex.Message & "shell\" & menukey)
                         err = True
-                        System.Threading.Thread.Sleep(2000)
+                        System.Threading.Thread.Sleep(WAITTIME)
                     Catch ex As NullReferenceException
                         Console.WriteLine("Error7 : " & ex.Message & "shell\" & menukey)
                         err = True
-                        System.Threading.Thread.Sleep(2000)
+                        System.Threading.Thread.Sleep(WAITTIME)
                     End Try
                     If rkeyApp IsNot Nothing Then rkeyApp.Close()
 
@@ -183,13 +183,13 @@ Module MdMain
             Registry.ClassesRoot.DeleteSubKeyTree(key & "\shell\OfficePw")
         Catch ex As System.UnauthorizedAccessException
             Console.WriteLine("Error8 : " & ex.Message & key & "\shell\OfficePw")
-            System.Threading.Thread.Sleep(2000)
+            System.Threading.Thread.Sleep(WAITTIME)
         Catch ex As ArgumentException
             Console.WriteLine("Error9 : " & ex.Message & key & "\shell\OfficePw")
-            System.Threading.Thread.Sleep(2000)
+            System.Threading.Thread.Sleep(WAITTIME)
         Catch ex As NullReferenceException
             Console.WriteLine("Error10 : " & ex.Message & key & "\shell\OfficePw")
-            System.Threading.Thread.Sleep(2000)
+            System.Threading.Thread.Sleep(WAITTIME)
         End Try
         Return 0
 

@@ -387,13 +387,13 @@ Partial Public Class FM_Main
     Public Sub CreateMyPanel()
         ' The overlay shows a wait cursor over the form while it is visible. LeaveMyPanel hides it
         ' but leaves the cursor setting in place.
-        NoPermitPanel.Visible() = True
+        NoPermitPanel.Visible = True
         NoPermitPanel.Cursor = Cursors.WaitCursor
     End Sub
 
     'キャンセルボタン表示
     Public Sub CreateCancelBtn()
-        BtnProcessCancel.Visible() = True
+        BtnProcessCancel.Visible = True
         ' The cancel button opts out of the wait cursor so it still looks clickable above the busy
         ' overlay.
         BtnProcessCancel.UseWaitCursor = False
@@ -405,12 +405,12 @@ Partial Public Class FM_Main
 
     'カスタムパネル非表示
     Public Sub LeaveMyPanel()
-        NoPermitPanel.Visible() = False
+        NoPermitPanel.Visible = False
     End Sub
 
     'キャンセルボタン非表示
     Public Sub LeaveCancelBtn()
-        BtnProcessCancel.Visible() = False
+        BtnProcessCancel.Visible = False
     End Sub
 
     Private Sub P_ListButton_Paint(sender As System.Object, e As System.Windows.Forms.PaintEventArgs)

@@ -6,10 +6,6 @@ Public Class FM_SearchSetting
         '複数指定を出力
         Dim i As Integer
 
-        Dim space As String = ""
-        Dim strTemp As String = ""
-        Dim strSearchWord As String = ""
-
         Dim searchWord As String = FM_Main.TBSearchWord.Text
 
         Dim TBWord As String
@@ -106,7 +102,7 @@ Public Class FM_SearchSetting
         Me.Close()
     End Sub
 
-    Private Sub FM_WordSearch_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub FM_SearchSetting_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         Me.Hide()
     End Sub
 End Class

@@ -6,10 +6,8 @@ using Microsoft.VisualBasic.CompilerServices;
 using Microsoft.Win32;
 using System.Collections;
 using System;
-using System.Collections.Generic;
 using System.Xml.Serialization;
 using System.Text;
-using System.Runtime.CompilerServices;
 
 namespace CustumSetup
 {
